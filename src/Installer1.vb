@@ -176,6 +176,8 @@ Public Class Installer1
                         Try
                             System.IO.Directory.Move(Installlocation, DesktopLocation)
                         Catch
+                            MsgBox("Playa!TraX Data Files could not be moved to your Desktop, so they have not been removed.", MsgBoxStyle.OkOnly, "Playa!TraX Data Files Not Backed up")
+                            Throw
                         End Try
                         Try
                             System.IO.Directory.Delete(Installlocation, True)

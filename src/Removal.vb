@@ -24,6 +24,8 @@ Public Class Removal
         g.DrawLine(top, 0, 69, Me.Width, 69)
         g.DrawLine(bottom, 0, 336, Me.Width, 336)
         g.DrawLine(top, 0, 337, Me.Width, 337)
+        top.Dispose()
+        bottom.Dispose()
     End Sub
 
     Private Sub btnNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNext.Click

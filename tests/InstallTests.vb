@@ -117,6 +117,14 @@ Public Class InstallTests
     End Sub
 
     <Fact>
+    Public Sub UninstallKeepsFilesWhenBackupFails()
+        Install()
+        Directory.Delete(desktop, True)
+        Run({DialogResult.Yes, DialogResult.Yes, DialogResult.OK, DialogResult.No}, "/u")
+        Assert.True(File.Exists(Path.Combine(installFolder, "playa!trax.exe")))
+    End Sub
+
+    <Fact>
     Public Sub UninstallWithoutBackupDeletesFiles()
         Install()
         Run({DialogResult.Yes, DialogResult.No, DialogResult.No}, "/u")
