@@ -49,14 +49,14 @@ Public Class Installer1
         ' The trailing separator lets file names be appended directly. This is the folder of this
         ' assembly, which also holds the shortcut template and the exe.
         locationPath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location) & System.IO.Path.DirectorySeparatorChar
-        Dim ptic As String = locationPath & "Playa!TraX.lnk"
+        Dim shortcutTemplate As String = locationPath & "Playa!TraX.lnk"
         Dim dshortcut As String
         Try
             dshortcut = System.Environment.GetFolderPath(System.Environment.SpecialFolder.Desktop) & System.IO.Path.DirectorySeparatorChar & "Playa!TraX.lnk"
             ' A missing parameter reads as Nothing and counts as false, so an existing desktop
             ' shortcut is deleted.
             If StringToBool(Context.Parameters("dshortcut")) = True Then
-                System.IO.File.Copy(ptic, dshortcut, True)
+                System.IO.File.Copy(shortcutTemplate, dshortcut, True)
             Else
                 If File.Exists(dshortcut) Then
                     File.Delete(dshortcut)
@@ -81,7 +81,7 @@ Public Class Installer1
                 If Not System.IO.Directory.Exists(qshortcut) Then
                     System.IO.Directory.CreateDirectory(qshortcut)
                 End If
-                System.IO.File.Copy(ptic, qshortcut & "Playa!TraX.lnk", True)
+                System.IO.File.Copy(shortcutTemplate, qshortcut & "Playa!TraX.lnk", True)
             Else
                 If File.Exists(qshortcut & "Playa!TraX.lnk") Then
                     File.Delete(qshortcut & "Playa!TraX.lnk")
