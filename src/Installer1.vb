@@ -163,9 +163,9 @@ Public Class Installer1
         Catch
         End Try
         If MsgBox("Do you wish to remove all Playa!TraX Customized Files?. This includes OSD, EQ Preset, Screen Captures, Voice Control, Playlists, Icons, and Skins. If you are reinstalling Playa!TraX you may wish to select 'No'. If you choose 'Yes' you will have the option to backup the files first.", MsgBoxStyle.YesNo, "Confirm File Delete") = MsgBoxResult.Yes Then
-            Dim Installlocation As String
+            Dim InstallLocation As String
             Dim DesktopLocation As String
-            Installlocation = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location) & System.IO.Path.DirectorySeparatorChar
+            InstallLocation = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location) & System.IO.Path.DirectorySeparatorChar
             Try
                 Try
                     If MsgBox("Do you wish to Backup Playa!TraX Data Files?.", MsgBoxStyle.YesNo, "Confirm Data File Backup") = MsgBoxResult.Yes Then
@@ -174,35 +174,35 @@ Public Class Installer1
                         DesktopLocation = System.Environment.GetFolderPath(System.Environment.SpecialFolder.Desktop) & System.IO.Path.DirectorySeparatorChar & "Playa!TraX Backup " & _
                             System.Guid.NewGuid.ToString
                         Try
-                            System.IO.Directory.Move(Installlocation, DesktopLocation)
+                            System.IO.Directory.Move(InstallLocation, DesktopLocation)
                         Catch
                             MsgBox("Playa!TraX Data Files could not be moved to your Desktop, so they have not been removed.", MsgBoxStyle.OkOnly, "Playa!TraX Data Files Not Backed up")
                             Throw
                         End Try
                         Try
-                            System.IO.Directory.Delete(Installlocation, True)
+                            System.IO.Directory.Delete(InstallLocation, True)
                         Catch
                         End Try
                         Try
                             ' The folder is recreated so ptic.dll and ptic.installstate can be
                             ' copied back to their original paths from the backup.
-                            System.IO.Directory.CreateDirectory(Installlocation)
+                            System.IO.Directory.CreateDirectory(InstallLocation)
                         Catch
                         End Try
                         Try
                             ' Copy runs without overwrite. If the file is already there, the
                             ' exception is swallowed and the existing file stays.
-                            File.Copy(DesktopLocation & System.IO.Path.DirectorySeparatorChar & "ptic.dll", Installlocation & System.IO.Path.DirectorySeparatorChar & "ptic.dll")
+                            File.Copy(DesktopLocation & System.IO.Path.DirectorySeparatorChar & "ptic.dll", InstallLocation & System.IO.Path.DirectorySeparatorChar & "ptic.dll")
                         Catch
                         End Try
                         Try
-                            File.Copy(DesktopLocation & System.IO.Path.DirectorySeparatorChar & "ptic.installstate", Installlocation & System.IO.Path.DirectorySeparatorChar & "ptic.installstate")
+                            File.Copy(DesktopLocation & System.IO.Path.DirectorySeparatorChar & "ptic.installstate", InstallLocation & System.IO.Path.DirectorySeparatorChar & "ptic.installstate")
                         Catch
                         End Try
                         MsgBox("Playa!TraX Data Files have been moved to your Desktop", MsgBoxStyle.OkOnly, "Playa!TraX Data Files Backed up")
                     Else
                         Try
-                            System.IO.Directory.Delete(Installlocation, True)
+                            System.IO.Directory.Delete(InstallLocation, True)
                         Catch
                         End Try
 
