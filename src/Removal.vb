@@ -32,7 +32,7 @@ Public Class Removal
         Me.DialogResult = Windows.Forms.DialogResult.OK
     End Sub
 
-    Private Sub btnCancel_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
+    Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         Me.DialogResult = Windows.Forms.DialogResult.Cancel
     End Sub
 End Class
