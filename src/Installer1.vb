@@ -114,9 +114,6 @@ Public Class Installer1
         If l_string = String.Empty Then
             Return False
         End If
-        If l_string = "" Then
-            Return False
-        End If
 
 
         If l_string = "0" Then
